@@ -1,8 +1,8 @@
 Option Strict Off
-Imports INNET
+Imports TELRIVEL
 
 Public Class pelroren_form_admin
-  Inherits INNET.BasePage
+  Inherits TELRIVEL.BasePage
 
   Protected WithEvents naglowek As System.Web.UI.WebControls.PlaceHolder
   Protected WithEvents stopka As System.Web.UI.WebControls.PlaceHolder

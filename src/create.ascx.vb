@@ -1,7 +1,7 @@
-Imports INNET.FunkcjeWeb
+Imports TELRIVEL.FunkcjeWeb
 
 Public Class pelroren_control_default
-    Inherits INNET.BaseControl
+    Inherits TELRIVEL.BaseControl
 
 #Region " Web Form Designer Generated Code "
 

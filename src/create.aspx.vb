@@ -1,7 +1,7 @@
-Imports INNET.FunkcjeWeb
+Imports TELRIVEL.FunkcjeWeb
 
 Public Class pelroren_form_create
-    Inherits INNET.BasePage
+    Inherits TELRIVEL.BasePage
 
 #Region " Web Form Designer Generated Code "
 

@@ -1,5 +1,5 @@
 Public Class pelroren_form_default
-    Inherits INNET.BasePage
+    Inherits TELRIVEL.BasePage
 
 #Region " Web Form Designer Generated Code "
 

@@ -1,7 +1,7 @@
-Imports INNET.FunkcjeWeb
+Imports TELRIVEL.FunkcjeWeb
 
 Public Class pelroren_form_details
-    Inherits INNET.BasePage
+    Inherits TELRIVEL.BasePage
 
 #Region " Web Form Designer Generated Code "
 
@@ -39,7 +39,7 @@ Public Class pelroren_form_details
         opened = False
         hasnum = False
         If Not obj_selected Then
-            Dim ds As New INNET.SqlData
+            Dim ds As New TELRIVEL.SqlData
             ds.CreateCommand("ws_srtrw_info_quick")
             ds.AddParamToCommand("@ID_sr", objID, SqlDbType.Int)
             ds.ExecuteDataReaderGlobal()

@@ -124,12 +124,12 @@ Public Class pelroren_form_details_prn
         If sContentType = "excel" Then Response.ContentType = "application/vnd.ms-excel"
 
         Try
-            Dim xmldoc As New Xml.XmlDocument
+            Dim xmldoc As New System.Xml.XmlDocument
             ' GetXml gives no XML declaration, so one naming Windows-1250 is prepended before
             ' parsing.
             xmldoc.LoadXml("<?xml version='1.0' encoding='Windows-1250'?>" & vbCrLf & ds.GetXml)
 
-            Dim xslt As New Xml.Xsl.XslTransform
+            Dim xslt As New System.Xml.Xsl.XslTransform
             xslt.Load(sTransformFile)
             ' Clearing first leaves only the transform output in the response.
             Response.Clear()

@@ -1,7 +1,7 @@
-Imports INNET
+Imports TELRIVEL
 
 Partial Class pelroren_control_details_modify_setnumber
-	Inherits INNET.BaseControl
+	Inherits TELRIVEL.BaseControl
 
 
 #Region " Web Form Designer Generated Code "
@@ -38,7 +38,7 @@ Partial Class pelroren_control_details_modify_setnumber
 
     Private Sub WezDane()
 
-        Dim Dan As INNET.SqlData = New INNET.SqlData
+        Dim Dan As TELRIVEL.SqlData = New TELRIVEL.SqlData
         Dim liczba As Integer
 
 		Dan.CreateCommand("ws_srtrw_info_details")
@@ -82,7 +82,7 @@ Partial Class pelroren_control_details_modify_setnumber
         Response.Write(ID_sr & " - " & NStan)
 
         Dim iRet As Integer
-        Dim Dan As INNET.SqlData = New INNET.SqlData
+        Dim Dan As TELRIVEL.SqlData = New TELRIVEL.SqlData
 
         Dan.BeginTran()
 
@@ -137,7 +137,7 @@ Partial Class pelroren_control_details_modify_setnumber
     End Sub
 
     Private Sub ibProp_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ibProp.Click
-        Dim Dan As INNET.SqlData = New SqlData
+        Dim Dan As TELRIVEL.SqlData = New SqlData
 
         Dan.CreateCommand("ws_srtrw_info_propnumer")
         Dan.AddParamToCommand("@ID_sr", ID_sr, SqlDbType.Int)

@@ -2,7 +2,7 @@ Option Strict Off
 Imports System.Web.Services
 Imports System.Web.Services.Protocols
 Imports System.ComponentModel
-Imports INNET
+Imports TELRIVEL
 
 <System.Web.Services.WebService(Namespace:="http://tempuri.org//ws")> Public Class ws
     Inherits System.Web.Services.WebService
