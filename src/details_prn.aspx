@@ -1,0 +1,1 @@
+<%@ Page Inherits="pelroren_form_details_prn" AutoEventWireup="false" %>

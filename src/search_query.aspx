@@ -1,0 +1,1 @@
+<%@ Page Inherits="pelroren_form_search_query" AutoEventWireup="false" %>
