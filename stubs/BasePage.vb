@@ -30,6 +30,21 @@ Namespace TELRIVEL
             Return Array.IndexOf(rights, right.ToLower()) >= 0
         End Function
 
+        ''' <summary>Mono's DataList marks its selected item only while binding, and the pages set
+        ''' SelectedIndex after binding: a list that still holds its data is bound once more.</summary>
+        Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
+            MyBase.OnPreRender(e)
+            Zaznacz(Me)
+        End Sub
+
+        Private Shared Sub Zaznacz(ByVal c As System.Web.UI.Control)
+            For Each d As System.Web.UI.Control In c.Controls
+                Dim lista As System.Web.UI.WebControls.DataList = TryCast(d, System.Web.UI.WebControls.DataList)
+                If lista IsNot Nothing AndAlso lista.DataSource IsNot Nothing AndAlso lista.SelectedIndex >= 0 Then lista.DataBind()
+                Zaznacz(d)
+            Next
+        End Sub
+
     End Class
 
 End Namespace
