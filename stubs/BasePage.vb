@@ -37,6 +37,13 @@ Namespace TELRIVEL
             Zaznacz(Me)
         End Sub
 
+        Protected Overrides Sub OnUnload(ByVal e As EventArgs)
+            For Each d As SqlData In SqlData.Otwarte
+                d.Dispose()
+            Next
+            MyBase.OnUnload(e)
+        End Sub
+
         Private Shared Sub Zaznacz(ByVal c As System.Web.UI.Control)
             For Each d As System.Web.UI.Control In c.Controls
                 Dim lista As System.Web.UI.WebControls.DataList = TryCast(d, System.Web.UI.WebControls.DataList)

@@ -2,6 +2,7 @@
 ' runs the program's stored procedures on MariaDB through MySqlConnector. The connection string
 ' is the web.config connection string "TELRIVEL". Procedure parameters that the caller did not
 ' add go as NULL; a ReturnValue parameter is the procedure's OUT parameter of the same name.
+' What a page leaves open is closed when the page unloads (BasePage).
 Imports System.Configuration
 Imports System.Data.Common
 Imports MySqlConnector
@@ -22,7 +23,17 @@ Namespace TELRIVEL
 
         Public Sub New()
             conn = New MySqlConnection(ConfigurationManager.ConnectionStrings("TELRIVEL").ConnectionString)
+            If System.Web.HttpContext.Current IsNot Nothing Then Otwarte.Add(Me)
         End Sub
+
+        ''' <summary>The SqlData objects made during this request.</summary>
+        Friend Shared ReadOnly Property Otwarte() As List(Of SqlData)
+            Get
+                Dim items As IDictionary = System.Web.HttpContext.Current.Items
+                If items("TELRIVEL.SqlData") Is Nothing Then items("TELRIVEL.SqlData") = New List(Of SqlData)
+                Return CType(items("TELRIVEL.SqlData"), List(Of SqlData))
+            End Get
+        End Property
 
         Private Sub Otworz()
             If conn.State <> ConnectionState.Open Then conn.Open()
