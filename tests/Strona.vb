@@ -57,14 +57,14 @@ Public Class Strona
     End Function
 
     ''' <summary>Fills fields by the controls' IDs, then posts the form.</summary>
-    Public Function Wyslij(ByVal wartosci As Object(,), Optional ByVal cel As String = "", Optional ByVal obrazek As String = "") As Strona
+    Public Function Wyslij(ByVal wartosci As Object(,), Optional ByVal cel As String = "", Optional ByVal obrazek As String = "", Optional ByVal argument As String = "") As Strona
         Dim dane As New Dictionary(Of String, String)(Pola)
         For i As Integer = 0 To wartosci.GetUpperBound(0)
             Dim nazwa As String = Pole(CStr(wartosci(i, 0)))
             If wartosci(i, 1) Is Nothing Then dane.Remove(nazwa) Else dane(nazwa) = CStr(wartosci(i, 1))
         Next
         dane("__EVENTTARGET") = cel
-        dane("__EVENTARGUMENT") = ""
+        dane("__EVENTARGUMENT") = argument
         If obrazek <> "" Then
             dane(Pole(obrazek) & ".x") = "1"
             dane(Pole(obrazek) & ".y") = "1"
