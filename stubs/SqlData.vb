@@ -79,11 +79,8 @@ Namespace TELRIVEL
                 End If
             End SyncLock
             For Each p As MySqlParameter In lista
-                If p.Direction <> ParameterDirection.ReturnValue AndAlso Not SQLComm.Parameters.Contains(p.ParameterName) _
-                   AndAlso Not SQLComm.Parameters.Contains("@" & p.ParameterName.TrimStart("@"c)) Then
-                    Dim brak As New MySqlParameter("@" & p.ParameterName.TrimStart("@"c), DBNull.Value)
-                    brak.Direction = p.Direction
-                    SQLComm.Parameters.Add(brak)
+                If p.Direction <> ParameterDirection.ReturnValue AndAlso Not SQLComm.Parameters.Contains(p.ParameterName) Then
+                    SQLComm.Parameters.Add(New MySqlParameter(p.ParameterName, DBNull.Value) With {.Direction = p.Direction})
                 End If
             Next
         End Sub
