@@ -66,7 +66,7 @@ Public Class ModifyTests
         Dim drugi As Integer = Nowy(Unikalna("stół"))
         Dim s As Strona = Modyfikuj(id, "mod_numer").Wyslij(obrazek:="ibProp")
         Dim numer As String = s.Pola(s.Pole("tbNumAktNew"))
-        Assert.Equal(Integer.Parse(Strona.Sql("SELECT MAX(numer) FROM srtrw")) + 1, Integer.Parse(numer))
+        Assert.Equal(Integer.Parse(Strona.Sql("SELECT IFNULL(MAX(numer), 0) FROM srtrw")) + 1, Integer.Parse(numer))
         s = s.Wyslij(obrazek:="ibSave")
         Assert.Equal(numer, s.Tekst("lblNumer"))
 

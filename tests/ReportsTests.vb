@@ -18,7 +18,14 @@ Public Class ReportsTests
         Assert.DoesNotContain("disabled", Regex.Match(s.Html, "<select[^>]*dlSrchLokal[^>]*>").Value)
         s = s.Wybierz("dlSrchLokal", "--Magazyn (" & Ile("ID_lokalu = 5") & ")")
         Assert.Contains(">--Kadry (" & Ile("ID_lokalu = 5 AND ID_dzialu = 3") & ")</option>", s.Html)
-        Assert.DoesNotContain("Utrzymanie ruchu (", s.Html)
+        Dim oczekiwane As New List(Of String)
+        For Each dzial As String In Strona.Sql("SELECT ID_dzialu, CONCAT(REPEAT('--', poziom), nazwa) FROM firma_dzial ORDER BY drzewko").Split(vbLf)
+            Dim pola As String() = dzial.Split(vbTab)
+            Dim ileWDziale As String = Ile("ID_lokalu = 5 AND ID_dzialu = " & pola(0))
+            If ileWDziale <> "0" Then oczekiwane.Add(pola(1) & " (" & ileWDziale & ")")
+        Next
+        Dim lista As String = Regex.Match(s.Html, "<select[^>]*dlSrchDzial.*?</select>", RegexOptions.Singleline).Value
+        Assert.Equal(oczekiwane, Regex.Matches(lista, "<option[^>]*>([^<]+)</option>").Select(Function(m) System.Net.WebUtility.HtmlDecode(m.Groups(1).Value)))
         s = s.Wybierz("dlSrchDzial", "--Kadry (" & Ile("ID_lokalu = 5 AND ID_dzialu = 3") & ")").Wyslij(obrazek:="butPrnt")
         Assert.Equal("details_prn.aspx?DO=prn_inwent&TYP=p&LOK=5&DZI=3", s.Okno())
 
