@@ -10,5 +10,5 @@
 </table>
 <asp:Label id="lblErr" runat="server" CssClass="ERR" />
 <asp:DataGrid id="gridKST" runat="server" AutoGenerateColumns="false" CssClass="GRID">
-<Columns><asp:BoundColumn DataField="numer" HeaderText="Numer" /><asp:BoundColumn DataField="nazwa" HeaderText="Nazwa" /></Columns>
+<Columns><asp:BoundColumn DataField="numer" HeaderText="Numer" /><asp:TemplateColumn HeaderText="Nazwa"><ItemTemplate><%# HttpUtility.HtmlEncode(DataBinder.Eval(Container.DataItem, "nazwa", "{0}")) %></ItemTemplate></asp:TemplateColumn></Columns>
 </asp:DataGrid>

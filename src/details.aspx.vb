@@ -62,7 +62,7 @@ Public Class pelroren_form_details
         Dim datalist_sel As Integer
         Dim arr3 As New ArrayList()
         arr3.Add("<A HREF='./search.aspx'>Wyszukiwanie</A>")
-        arr3.Add("<A HREF='./details.aspx?ID=" & objID & "'>" & nazwa & "</A>")
+        arr3.Add("<A HREF='./details.aspx?ID=" & objID & "'>" & Server.HtmlEncode(nazwa) & "</A>")
         Me.DataList1.DataSource = arr3
         Me.DataList1.DataBind()
         ' Index 1 highlights the record-name entry.

@@ -63,7 +63,7 @@ Public Class pelroren_control_details_descr
             lblKat.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("kateg_nazwa"), "", 0)
             lblLok.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("lokal_nazwa"), "", 0)
             lblDzial.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("dzial_nazwa"), "", 0)
-            lblNazwa.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("nazwa"), "", 0)
+            lblNazwa.Text = Server.HtmlEncode(TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("nazwa"), "", 0))
             lblNumer.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("numer"), "", 0)
             lblDatWprow.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("data_pocz"), "", 0)
             lblWartPocz.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("wart_pocz"), "", 0)

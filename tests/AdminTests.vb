@@ -6,14 +6,14 @@ Public Class AdminTests
 
     <Fact>
     Public Sub ListSelectsACategoryAndShowsItsAssets()
-        Dim nazwa As String = Unikalna("fotel")
+        Dim nazwa As String = Unikalna("fotel <2m> &")
         Nowy(nazwa, kategoria:="Meble")
         Dim s As Strona = Strona.Otworz("admin.aspx?OPT=0")
         Assert.Contains("admin.aspx?OPT=0&ID=2'>Meble</a>", s.Html)
         s = Strona.Otworz("admin.aspx?OPT=0&ID=2")
         Assert.Contains("class=""ROWHIGH""><a href='admin.aspx?OPT=0&ID=2'>Meble", s.Html)
         Assert.Equal("Meble", s.Tekst("lblNazwa"))
-        Assert.Contains("<td>" & nazwa.Substring(0, 1).ToUpper() & nazwa.Substring(1) & "</td>", s.Html)
+        Assert.Contains("<td>" & System.Net.WebUtility.HtmlEncode("F" & nazwa.Substring(1)) & "</td>", s.Html)
         Assert.DoesNotContain("ibDelete", s.Html)
         Assert.Equal("-1", Strona.Sql("CALL ws_srtrw_slow_kateg_del(2, @r); SELECT @r"))
     End Sub

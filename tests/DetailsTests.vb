@@ -2,10 +2,13 @@ Public Class DetailsTests
 
     <Fact>
     Public Sub DescriptionShowsTheAssetAndItsHistory()
-        Dim nazwa As String = Unikalna("projektor")
+        Dim nazwa As String = Unikalna("projektor <2m> &")
         Dim id As Integer = Nowy(nazwa, dzial:=" Produkcja", lokal:=" Hala")
         Strona.Otworz("details.aspx?ID=" & id & "&OPT=4&FOPT=mod_wartakt").Wyslij({{"tbWartAktNew", "900"}}, obrazek:="ibSave")
         Dim s As Strona = Strona.Otworz("details.aspx?ID=" & id)
+        Dim kod As String = System.Net.WebUtility.HtmlEncode("P" & nazwa.Substring(1))
+        Assert.Contains(">" & kod & "</A>", s.Html)
+        Assert.Contains(">" & kod & "</span>", s.Html)
         Assert.Equal("Środek trwały", s.Tekst("lblRodzaj"))
         Assert.Equal("Produkcja", s.Tekst("lblDzial"))
         Assert.Equal("Hala", s.Tekst("lblLok"))
