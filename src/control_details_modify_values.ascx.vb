@@ -115,7 +115,7 @@ Public Class pelroren_control_details_modify_values
 
     ''' <summary>
     ''' Expects sd to carry the caller's open transaction. A history row is written only when the
-    ''' procedure reports errcode 0.
+    ''' procedure reports errcode 0; otherwise its message is added to lblErr.
     ''' </summary>
     Private Sub UpdateOpis(ByVal sd As TELRIVEL.SqlData, ByVal opis_cur As String, ByVal opis_new As String)
 
@@ -140,6 +140,8 @@ Public Class pelroren_control_details_modify_values
             sd.AddParamToCommand("@user_id", Page.PageVars_User.UserData.UserID, SqlDbType.Int)
             sd.ExecuteNonQuery()
 
+        Else
+            lblErr.Text &= errmsg & "<BR>" & vbCrLf
         End If
 
     End Sub
@@ -167,6 +169,8 @@ Public Class pelroren_control_details_modify_values
             sd.AddParamToCommand("@user_id", Page.PageVars_User.UserData.UserID, SqlDbType.Int)
             sd.ExecuteNonQuery()
 
+        Else
+            lblErr.Text &= errmsg & "<BR>" & vbCrLf
         End If
 
     End Sub
@@ -195,6 +199,8 @@ Public Class pelroren_control_details_modify_values
             sd.AddParamToCommand("@user_id", Page.PageVars_User.UserData.UserID, SqlDbType.Int)
             sd.ExecuteNonQuery()
 
+        Else
+            lblErr.Text &= errmsg & "<BR>" & vbCrLf
         End If
 
     End Sub
@@ -233,6 +239,8 @@ Public Class pelroren_control_details_modify_values
             sd.AddParamToCommand("@user_id", Page.PageVars_User.UserData.UserID, SqlDbType.Int)
             sd.ExecuteNonQuery()
 
+        Else
+            lblErr.Text &= errmsg & "<BR>" & vbCrLf
         End If
 
     End Sub
@@ -261,6 +269,8 @@ Public Class pelroren_control_details_modify_values
             sd.AddParamToCommand("@user_id", Page.PageVars_User.UserData.UserID, SqlDbType.Int)
             sd.ExecuteNonQuery()
 
+        Else
+            lblErr.Text &= errmsg & "<BR>" & vbCrLf
         End If
 
     End Sub
@@ -289,6 +299,8 @@ Public Class pelroren_control_details_modify_values
             sd.AddParamToCommand("@user_id", Page.PageVars_User.UserData.UserID, SqlDbType.Int)
             sd.ExecuteNonQuery()
 
+        Else
+            lblErr.Text &= errmsg & "<BR>" & vbCrLf
         End If
 
     End Sub
@@ -365,6 +377,13 @@ Public Class pelroren_control_details_modify_values
         End If
         If producent_cur <> producent_new Then UpdateProduc(sd, producent_cur, producent_new)
         If serial_cur <> serial_new Then UpdateSerial(sd, serial_cur, serial_new)
+
+        ' A refused update rolls back the others too and leaves its message on the page.
+        If lblErr.Text <> "" Then
+            sd.RollbackTran()
+            sd.Dispose()
+            Exit Sub
+        End If
 
         sd.CommitTran()
         sd.Dispose()

@@ -2,3 +2,4 @@
 Obecny dział: <asp:Label id="lblDzialCurr" runat="server" /><br>
 Nowy dział: <asp:DropDownList id="dlDzialNew" runat="server" />
 <asp:ImageButton id="ibSave" runat="server" ImageUrl="img/save.svg" AlternateText="Zapisz" />
+<asp:Label id="lblErr" runat="server" CssClass="ERR" />

@@ -2,3 +2,4 @@
 Obecny lokal: <asp:Label id="lblLokalCurr" runat="server" /><br>
 Nowy lokal: <asp:DropDownList id="dlLokalNew" runat="server" />
 <asp:ImageButton id="ibSave" runat="server" ImageUrl="img/save.svg" AlternateText="Zapisz" />
+<asp:Label id="lblErr" runat="server" CssClass="ERR" />

@@ -129,4 +129,6 @@ Partial Public Class pelroren_control_details_modify_wartakt
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
     Protected WithEvents ibSave As Global.System.Web.UI.WebControls.ImageButton
+
+    Protected WithEvents lblErr As Global.System.Web.UI.WebControls.Label
 End Class

@@ -81,6 +81,11 @@ Public Class pelroren_control_details_modify_wartakt
         oData.CommitTran()
         oData.Dispose() : oData = Nothing
 
+        ' A refused change shows the procedure's message and stays on the page.
+        If errcode <> 0 Then
+            lblErr.Text = errmsg
+            Exit Sub
+        End If
         ' Redirecting with the ID reloads the control as a first visit, so the stored value is
         ' read again.
         Response.Redirect(Request.Path & "?ID=" & ID_sr)

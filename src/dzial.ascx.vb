@@ -29,6 +29,7 @@ Public Class pelroren_control_details_modify_move_dzial
     Protected WithEvents ibSave As System.Web.UI.WebControls.ImageButton
     Protected WithEvents lblDzialCurr As System.Web.UI.WebControls.Label
     Protected WithEvents dlDzialNew As System.Web.UI.WebControls.DropDownList
+    Protected WithEvents lblErr As System.Web.UI.WebControls.Label
 
     Private designerPlaceholderDeclaration As System.Object
 
@@ -145,12 +146,13 @@ Public Class pelroren_control_details_modify_move_dzial
         End With
         sqld = Nothing
 
-        ' Only a positive id from the history insert leads to the printable prn_dzial document.
+        ' Only a positive id from the history insert leads to the printable prn_dzial document. A
+        ' refused move shows the procedure's message; any other value reloads this page.
         If retval > 0 Then
             Response.Redirect("details_prn.aspx?DO=prn_dzial&ID=" & ID_sr & "&OID=" & retval)
+        ElseIf reterr <> 0 Then
+            lblErr.Text = errmsg
         Else
-            Response.Write(retval)
-            Response.End()
             Response.Redirect(Request.Path & "?ID=" & ID_sr)
         End If
 

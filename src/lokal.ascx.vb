@@ -28,6 +28,7 @@ Public Class pelroren_control_details_modify_move_lokal
     Protected WithEvents ibSave As System.Web.UI.WebControls.ImageButton
     Protected WithEvents lblLokalCurr As System.Web.UI.WebControls.Label
     Protected WithEvents dlLokalNew As System.Web.UI.WebControls.DropDownList
+    Protected WithEvents lblErr As System.Web.UI.WebControls.Label
     Protected WithEvents tabLokal As System.Web.UI.HtmlControls.HtmlTable
 
     Private designerPlaceholderDeclaration As System.Object
@@ -146,10 +147,12 @@ Public Class pelroren_control_details_modify_move_lokal
         End With
         sqld = Nothing
 
-        ' A positive id opens the printable prn_lokal document. Any other value reloads this page
-        ' for the same asset.
+        ' A positive id opens the printable prn_lokal document. A refused move shows the
+        ' procedure's message; any other value reloads this page for the same asset.
         If retval > 0 Then
             Response.Redirect("details_prn.aspx?DO=prn_lokal&ID=" & ID_sr & "&OID=" & retval)
+        ElseIf reterr <> 0 Then
+            lblErr.Text = errmsg
         Else
             Response.Redirect(Request.Path & "?ID=" & ID_sr)
         End If

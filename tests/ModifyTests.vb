@@ -46,6 +46,23 @@ Public Class ModifyTests
         Assert.Equal("mnt_fin_akt" & vbTab & "1000.00" & vbTab & "750.25", Strona.Sql("SELECT typ_oper, dec_przed, dec_po FROM srtrw_oper WHERE ID_sr = " & id & " ORDER BY ID_oper DESC LIMIT 1"))
     End Sub
 
+    <Fact>
+    Public Sub ChangesMadeMeanwhileAreRefusedWithTheMessage()
+        Dim id As Integer = Nowy(Unikalna("kamera"))
+        Dim dane As Strona = Modyfikuj(id, "mod_dane"), wartosc As Strona = Modyfikuj(id, "mod_wartakt"), dzial As Strona = Modyfikuj(id, "mod_dzial")
+        Modyfikuj(id, "mod_dane").Wyslij({{"tbNumFakt", "FV/1"}, {"tbDatFakt", "2026-01-02"}}, obrazek:="ibSave")
+        Modyfikuj(id, "mod_wartakt").Wyslij({{"tbWartAktNew", "800"}}, obrazek:="ibSave")
+        Modyfikuj(id, "mod_dzial").Wybierz("dlDzialNew", "--Kadry", False).Wyslij(obrazek:="ibSave")
+        Dim stan As String = "SELECT opis, fakt_nr, wart_akt, ID_dzialu, (SELECT COUNT(*) FROM srtrw_oper o WHERE o.ID_sr = s.ID_sr) FROM srtrw s WHERE ID_sr = " & id
+        Dim przed As String = Strona.Sql(stan)
+
+        Const Zmienione As String = "Dane zostały w międzyczasie zmienione!"
+        Assert.Contains(Zmienione, dane.Wyslij({{"tbOpis", "inny opis"}, {"tbNumFakt", "FV/2"}, {"tbDatFakt", "2026-01-03"}}, obrazek:="ibSave").Tekst("lblErr"))
+        Assert.Equal(Zmienione, wartosc.Wyslij({{"tbWartAktNew", "700"}}, obrazek:="ibSave").Tekst("lblErr"))
+        Assert.Equal(Zmienione, dzial.Wybierz("dlDzialNew", "Produkcja", False).Wyslij(obrazek:="ibSave").Tekst("lblErr"))
+        Assert.Equal(przed, Strona.Sql(stan))
+    End Sub
+
     <Theory>
     <InlineData("mod_dzial", "dlDzialNew", "--Kadry", "lblDzialCurr", "Dowód przesunięcia do działu", "Księgowość", "Kadry")>
     <InlineData("mod_lokal", "dlLokalNew", "--Magazyn", "lblLokalCurr", "Dowód przesunięcia do lokalu", "Pokój 101", "Magazyn")>
