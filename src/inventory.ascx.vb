@@ -66,6 +66,9 @@ Partial Class pelroren_control_reports_inventory
         'zli lokalizacje dla wybranego typu sprzetu
 
         dlSrchLokal.Enabled = False
+        ' The departments listed belong to the previous type and location.
+        dlSrchDzial.Enabled = False
+        dlSrchDzial.Items.Clear()
         butPrnt.Visible = False
         ' Clearing the type leaves the location list disabled and printing hidden; its old items
         ' are not removed.

@@ -28,6 +28,7 @@ Public Class ReportsTests
         Assert.Equal(oczekiwane, Regex.Matches(lista, "<option[^>]*>([^<]+)</option>").Select(Function(m) System.Net.WebUtility.HtmlDecode(m.Groups(1).Value)))
         s = s.Wybierz("dlSrchDzial", "--Kadry (" & Ile("ID_lokalu = 5 AND ID_dzialu = 3") & ")").Wyslij(obrazek:="butPrnt")
         Assert.Equal("details_prn.aspx?DO=prn_inwent&TYP=p&LOK=5&DZI=3", s.Okno())
+        Assert.Equal("details_prn.aspx?DO=prn_inwent&TYP=s&LOK=0&DZI=0", s.Wybierz("dlSrchTyp", "Środek trwały").Wyslij(obrazek:="butPrnt").Okno())
 
         Dim arkusz As String = Strona.Otworz(s.Okno()).Html
         Assert.Contains(kadry1, arkusz)

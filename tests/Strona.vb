@@ -32,11 +32,11 @@ Public Class Strona
         For Each m As Match In Regex.Matches(s.Html, "<select\b([^>]*)>(.*?)</select>", RegexOptions.Singleline)
             If m.Groups(1).Value.Contains("disabled") Then Continue For
             Dim opcje As MatchCollection = Regex.Matches(m.Groups(2).Value, "<option\b[^>]*>")
-            Dim wybrana As String = ""
+            Dim wybrana As String = Nothing
             For Each o As Match In opcje
-                If o.Value.Contains("selected") OrElse wybrana = "" Then wybrana = WebUtility.HtmlDecode(Atrybut(o.Value, "value"))
+                If o.Value.Contains("selected") OrElse wybrana Is Nothing Then wybrana = WebUtility.HtmlDecode(Atrybut(o.Value, "value"))
             Next
-            s.Pola(Atrybut(m.Value, "name")) = wybrana
+            s.Pola(Atrybut(m.Value, "name")) = If(wybrana, "")
         Next
         For Each m As Match In Regex.Matches(s.Html, "<textarea\b([^>]*)>(.*?)</textarea>", RegexOptions.Singleline)
             s.Pola(Atrybut(m.Value, "name")) = WebUtility.HtmlDecode(m.Groups(2).Value.TrimStart(ChrW(13), ChrW(10)))
