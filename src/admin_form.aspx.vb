@@ -43,8 +43,9 @@ Public Class pelroren_form_admin
       .Add("<A HREF='./admin.aspx?OPT=0'>Kategorie</A>")
     End With
     Dim OPT As Integer = WezInt(WezParam("OPT", False, 0), 0)
-    ' OPT is kept within 0 to DataList.Count - 1; anything outside that becomes 0.
-    If OPT < 0 OrElse OPT > DataList.Count - 1 Then OPT = 0
+    ' OPT is kept within 0 to DataList.Count - 2 (item 0 is the heading); anything outside that
+    ' becomes 0.
+    If OPT < 0 OrElse OPT > DataList.Count - 2 Then OPT = 0
     DataList1.DataSource = DataList
     DataList1.DataBind()
     ' Item 0 is the heading, so each option's entry sits one index higher; OPT 0 selects item 1,

@@ -48,6 +48,7 @@ Public Class pelroren_control_details_modify_wartakt
         Dim errcode As Integer
         Dim errmsg As String
         Dim oData As TELRIVEL.SqlData
+        If Not Page.IsValid Then Exit Sub
 
         '''''''''''nowa wartosc
         Dim decWartAktPR As Decimal = TELRIVEL.FunkcjeWeb.WezDec(ViewState("PWAKT"), 0D)

@@ -44,9 +44,7 @@ Partial Class pelroren_control_details_modify_setnumber
 		Dan.CreateCommand("ws_srtrw_info_details")
 		Dan.AddParamToCommand("@ID_sr", FunkcjeWeb.WezInt(FunkcjeWeb.WezParam("ID", False, 0), 0), SqlDbType.Int)
 		Dan.ExecuteDataReaderGlobal()
-		Dan.SQLDReader.Read()
-
-        liczba = FunkcjeWeb.WezInt(Dan.SQLDReader.Item("numer"), 0)
+		If Dan.SQLDReader.Read() Then liczba = FunkcjeWeb.WezInt(Dan.SQLDReader.Item("numer"), 0)
 
         If liczba > 0 Then
             tbNumAktNew.Text = CStr(liczba)
@@ -78,8 +76,6 @@ Partial Class pelroren_control_details_modify_setnumber
         OStan = FunkcjeWeb.WezStr(ViewState("DNUMER"), "", 0)
 
         Dim infodod As String = ""
-
-        Response.Write(ID_sr & " - " & NStan)
 
         Dim iRet As Integer
         Dim Dan As TELRIVEL.SqlData = New TELRIVEL.SqlData

@@ -26,9 +26,9 @@ Public Class pelroren_form_reports
         rep_items.Add("<A HREF='./reports.aspx?OPT=0'>Inwentarz</A>")
 
         Dim sel As Integer = TELRIVEL.FunkcjeWeb.WezInt(TELRIVEL.FunkcjeWeb.WezParam("OPT", False, 0), 0)
-        ' An OPT outside the list falls back to 0, so an unknown or missing option opens the
-        ' inventory report.
-        If sel < 0 OrElse sel > rep_items.Count - 1 Then
+        ' An OPT outside the options (item 0 is the heading) falls back to 0, so an unknown or
+        ' missing option opens the inventory report.
+        If sel < 0 OrElse sel > rep_items.Count - 2 Then
             sel = 0
         End If
 
