@@ -37,21 +37,21 @@ Public Class pelroren_form_admin
     If Not SprCredential("admin") Then
       Response.Redirect("./")
     End If
-    Dim DataList As New ArrayList
-    With DataList
+    Dim menu As New ArrayList
+    With menu
       .Add("Administracja")
       .Add("<A HREF='./admin.aspx?OPT=0'>Kategorie</A>")
     End With
     Dim OPT As Integer = WezInt(WezParam("OPT", False, 0), 0)
-    ' OPT is kept within 0 to DataList.Count - 2 (item 0 is the heading); anything outside that
+    ' OPT is kept within 0 to menu.Count - 2 (item 0 is the heading); anything outside that
     ' becomes 0.
-    If OPT < 0 OrElse OPT > DataList.Count - 2 Then OPT = 0
-    DataList1.DataSource = DataList
+    If OPT < 0 OrElse OPT > menu.Count - 2 Then OPT = 0
+    DataList1.DataSource = menu
     DataList1.DataBind()
     ' Item 0 is the heading, so each option's entry sits one index higher; OPT 0 selects item 1,
     ' the Kategorie link.
     DataList1.SelectedIndex = OPT + 1
-    DataList = Nothing
+    menu = Nothing
     Select Case OPT
       Case 0
         mainHolder.Controls.Add(LoadControl("admin_kateg.ascx"))

@@ -300,10 +300,10 @@ Public Class pelroren_control_create
         lblPodsFaktNo.Text = HttpUtility.HtmlEncode(CStr(ViewState("FaktNo")))
         ViewState("RokProd") = 0
 
-        Dim bParseOK As Boolean
-        Dim dData As Date = WezDate(tbSrFaktDt.Text, bParseOK)
+        Dim datFakt_err As Boolean
+        Dim dData As Date = WezDate(tbSrFaktDt.Text, datFakt_err)
         ViewState("FaktDt") = dData
-        If Not bParseOK Then
+        If Not datFakt_err Then
             lblPodsFaktDt.Text = String.Format("{0:yyyy-MM-dd}", ViewState("FaktDt"))
         End If
 

@@ -28,14 +28,14 @@ Public Class pelroren_form_create
         ' aborts the rest of the page.
         If Not SprCredential("write") Then Response.Redirect("./")
 
-        Dim arr3 As New ArrayList()
-        arr3.Add("<A HREF='./create.aspx'>Utwórz nowy</A>")
+        Dim menu As New ArrayList()
+        menu.Add("<A HREF='./create.aspx'>Utwórz nowy</A>")
 
         ' OPT defaults to 0. The menu is bound only when OPT indexes an existing entry, so any
         ' other value leaves it empty.
         Dim datalist_sel As Integer = WezInt(WezParam("OPT", False, 0), 0)
-        If datalist_sel >= 0 AndAlso datalist_sel < arr3.Count Then
-            Me.DataList1.DataSource = arr3
+        If datalist_sel >= 0 AndAlso datalist_sel < menu.Count Then
+            Me.DataList1.DataSource = menu
             Me.DataList1.DataBind()
             Me.DataList1.SelectedIndex = datalist_sel
         End If

@@ -39,17 +39,17 @@ Public Class pelroren_form_details
         opened = False
         hasnum = False
         If Not obj_selected Then
-            Dim ds As New TELRIVEL.SqlData
-            ds.CreateCommand("ws_srtrw_info_quick")
-            ds.AddParamToCommand("@ID_sr", objID, SqlDbType.Int)
-            ds.ExecuteDataReaderGlobal()
+            Dim sd As New TELRIVEL.SqlData
+            sd.CreateCommand("ws_srtrw_info_quick")
+            sd.AddParamToCommand("@ID_sr", objID, SqlDbType.Int)
+            sd.ExecuteDataReaderGlobal()
 
             ' A missing or unparseable ID becomes 0. If no row comes back, the page redirects
             ' below.
-            If Not IsNothing(ds.SQLDReader) AndAlso ds.SQLDReader.Read() Then
-                nazwa = WezStr(ds.SQLDReader("nazwa"), "", 0)
-                opened = WezBool(ds.SQLDReader("opened"), False)
-                hasnum = WezBool(ds.SQLDReader("hasnum"), False)
+            If Not IsNothing(sd.SQLDReader) AndAlso sd.SQLDReader.Read() Then
+                nazwa = WezStr(sd.SQLDReader("nazwa"), "", 0)
+                opened = WezBool(sd.SQLDReader("opened"), False)
+                hasnum = WezBool(sd.SQLDReader("hasnum"), False)
                 obj_selected = True
             End If
         End If
@@ -60,10 +60,10 @@ Public Class pelroren_form_details
 
 
         Dim datalist_sel As Integer
-        Dim arr3 As New ArrayList()
-        arr3.Add("<A HREF='./search.aspx'>Wyszukiwanie</A>")
-        arr3.Add("<A HREF='./details.aspx?ID=" & objID & "'>" & Server.HtmlEncode(nazwa) & "</A>")
-        Me.DataList1.DataSource = arr3
+        Dim menu As New ArrayList()
+        menu.Add("<A HREF='./search.aspx'>Wyszukiwanie</A>")
+        menu.Add("<A HREF='./details.aspx?ID=" & objID & "'>" & Server.HtmlEncode(nazwa) & "</A>")
+        Me.DataList1.DataSource = menu
         Me.DataList1.DataBind()
         ' Index 1 highlights the record-name entry.
         Me.DataList1.SelectedIndex = 1
@@ -86,32 +86,32 @@ Public Class pelroren_form_details
         nazwy.CopyTo(tab)
 
 
-        arr3 = New ArrayList
+        menu = New ArrayList
         Dim j As Integer
-        Dim datalist2_l As Integer = -1
+        Dim loaded_tab As Integer = -1
         Dim datalist2_sel As Integer = -1
 
         datalist_sel = WezInt(WezParam("OPT", False, 0), 1)
 
         For j = 0 To UBound(tab)
             If opt And 2 ^ j Then
-                arr3.Add("<A HREF='" & WezUrl("OPT,FOPT", True) & "OPT=" & 2 ^ j & "'>" & tab(j) & "</A>")
+                menu.Add("<A HREF='" & WezUrl("OPT,FOPT", True) & "OPT=" & 2 ^ j & "'>" & tab(j) & "</A>")
                 ' OPT holds the tab's bit value, not its position. With opt 5 and an opened
-                ' record, OPT=4 gives datalist2_l 2 and datalist2_sel 1.
+                ' record, OPT=4 gives loaded_tab 2 and datalist2_sel 1.
                 If datalist_sel = 2 ^ j Then
-                    datalist2_l = j
-                    datalist2_sel = arr3.Count - 1
+                    loaded_tab = j
+                    datalist2_sel = menu.Count - 1
                 End If
             End If
         Next
-        Datalist2.DataSource = arr3
+        Datalist2.DataSource = menu
         Datalist2.DataBind()
         Datalist2.SelectedIndex = datalist2_sel
         nazwy = Nothing
-        arr3 = Nothing
+        menu = Nothing
         ' An OPT that matches no visible tab leaves -1, so nothing is selected and no content
         ' control loads.
-        Select Case datalist2_l
+        Select Case loaded_tab
             Case 2
                 Dim ctrl2 As pelroren_control_details_modify = CType(LoadControl("details_modify.ascx"), pelroren_control_details_modify)
                 ctrl2.hasnum = hasnum

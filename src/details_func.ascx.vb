@@ -61,14 +61,14 @@ Public Class pelroren_control_details_func
                 tmp = tmp & "... okienko w trakcie otwierania ..."
                 plhFunc.Controls.Add(New System.Web.UI.LiteralControl(tmp))
             Case "prn_dzial", "prn_lokal"
-                Dim x As pelroren_control_details_func_seloper
+                Dim ctrl As pelroren_control_details_func_seloper
                 ' The control is added on every request with FOPT set, so it is recreated on
                 ' postbacks and its events can fire.
-                x = CType(Me.LoadControl("details_func_seloper.ascx"), pelroren_control_details_func_seloper)
-                x.ID_sr = objID
-                x.ID_opt = TELRIVEL.FunkcjeWeb.WezStr(TELRIVEL.FunkcjeWeb.WezParam("FOPT", False, 0), "", 0).ToLower
-                plhFunc.Controls.Add(x)
-                x = Nothing
+                ctrl = CType(Me.LoadControl("details_func_seloper.ascx"), pelroren_control_details_func_seloper)
+                ctrl.ID_sr = objID
+                ctrl.ID_opt = TELRIVEL.FunkcjeWeb.WezStr(TELRIVEL.FunkcjeWeb.WezParam("FOPT", False, 0), "", 0).ToLower
+                plhFunc.Controls.Add(ctrl)
+                ctrl = Nothing
         End Select
 
         ' IndexOf gives -1 when FOPT matches no listed option.

@@ -31,11 +31,11 @@ Public Class pelroren_control_details_modify
 
         Select Case fopt
             Case "mod_dane"
-                Dim x As pelroren_control_details_modify_values
-                x = CType(Me.LoadControl("details_modify_values.ascx"), pelroren_control_details_modify_values)
-                x.hasnum = hasnum
-                x.isopened = isopened
-                plhFunc.Controls.Add(x)
+                Dim ctrl As pelroren_control_details_modify_values
+                ctrl = CType(Me.LoadControl("details_modify_values.ascx"), pelroren_control_details_modify_values)
+                ctrl.hasnum = hasnum
+                ctrl.isopened = isopened
+                plhFunc.Controls.Add(ctrl)
             Case "mod_wartakt"
                 plhFunc.Controls.Add(Me.LoadControl("details_modify_wartakt.ascx"))
             Case "mod_dzial"

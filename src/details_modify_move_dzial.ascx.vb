@@ -60,7 +60,7 @@ Public Class pelroren_control_details_modify_move_dzial
                 ' The current department id and name are kept in view state. The save then logs
                 ' the assignment the user saw, not one re-read at click time.
                 ViewState.Item("DZAKT") = dziacur
-                ViewState.Item("DZAAKTTXT") = lblDzialCurr.Text
+                ViewState.Item("DZAKTTXT") = lblDzialCurr.Text
             End If
 
             .CloseDataReader()
@@ -92,7 +92,7 @@ Public Class pelroren_control_details_modify_move_dzial
 
         dziacur = WezInt(ViewState("DZAKT"), 0)
         dzianew = WezInt(dlDzialNew.SelectedValue, 0)
-        dzinazcur = ViewState.Item("DZAAKTTXT")
+        dzinazcur = ViewState.Item("DZAKTTXT")
         ' Every "--" is removed from the chosen text before it is stored as the new name.
         dzinaznew = WezStr(dlDzialNew.SelectedItem.Text, "", 0).Replace("--", "")
 

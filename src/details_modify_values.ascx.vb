@@ -310,7 +310,7 @@ Public Class pelroren_control_details_modify_values
 
         lblErr.Text = ""
 
-        Dim rr, datFakt_err As Boolean
+        Dim datFakt_cur_err, datFakt_err As Boolean
         Dim sb As New System.Text.StringBuilder
         Dim datFakt As Date, datFakt_cur As Date
 
@@ -321,7 +321,7 @@ Public Class pelroren_control_details_modify_values
         Dim uzyt_cur As String = ViewState.Item("DUZYT")
         ' Uses the same fallback and format as the date box, so an unchanged empty date gives
         ' equal values on both sides and no update.
-        datFakt_cur = WezDate(ViewState.Item("DDFAK"), rr, "1900-01-01", "yyyy-MM-dd")
+        datFakt_cur = WezDate(ViewState.Item("DDFAK"), datFakt_cur_err, "1900-01-01", "yyyy-MM-dd")
         Dim producent_cur As String = ViewState.Item("DPROD")
         Dim serial_cur As String = ViewState.Item("DSER")
 

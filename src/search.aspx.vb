@@ -28,14 +28,14 @@ Public Class pelroren_form_search
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim al As New ArrayList
-        al.Add("<A HREF='./search.aspx'>Wyszukiwanie</A>")
+        Dim menu As New ArrayList
+        menu.Add("<A HREF='./search.aspx'>Wyszukiwanie</A>")
         Dim opt As Integer = WezInt(WezParam("OPT", False))
 
-        ' The menu is bound only when OPT is a valid index into al. Any other value leaves it
+        ' The menu is bound only when OPT is a valid index into menu. Any other value leaves it
         ' unbound, but the search control is still loaded.
-        If opt >= 0 AndAlso opt < al.Count Then
-            DataList1.DataSource = al
+        If opt >= 0 AndAlso opt < menu.Count Then
+            DataList1.DataSource = menu
             DataList1.DataBind()
 
             DataList1.SelectedIndex = opt
