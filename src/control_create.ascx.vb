@@ -301,8 +301,7 @@ Public Class pelroren_control_create
         ViewState("RokProd") = 0
 
         Dim datFakt_err As Boolean
-        Dim dData As Date = WezDate(tbSrFaktDt.Text, datFakt_err)
-        ViewState("FaktDt") = dData
+        ViewState("FaktDt") = WezDate(tbSrFaktDt.Text, datFakt_err)
         If Not datFakt_err Then
             lblPodsFaktDt.Text = String.Format("{0:yyyy-MM-dd}", ViewState("FaktDt"))
         End If

@@ -82,8 +82,6 @@ Public Class pelroren_form_details
         If opened Then
             nazwy.Add("Modyfikuj dane")
         End If
-        Dim tab(nazwy.Count - 1) As String
-        nazwy.CopyTo(tab)
 
 
         menu = New ArrayList
@@ -93,9 +91,9 @@ Public Class pelroren_form_details
 
         datalist_sel = WezInt(WezParam("OPT", False, 0), 1)
 
-        For j = 0 To UBound(tab)
+        For j = 0 To nazwy.Count - 1
             If opt And 2 ^ j Then
-                menu.Add("<A HREF='" & WezUrl("OPT,FOPT", True) & "OPT=" & 2 ^ j & "'>" & tab(j) & "</A>")
+                menu.Add("<A HREF='" & WezUrl("OPT,FOPT", True) & "OPT=" & 2 ^ j & "'>" & nazwy(j) & "</A>")
                 ' OPT holds the tab's bit value, not its position. With opt 5 and an opened
                 ' record, OPT=4 gives loaded_tab 2 and datalist2_sel 1.
                 If datalist_sel = 2 ^ j Then

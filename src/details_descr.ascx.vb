@@ -71,8 +71,6 @@ Public Class pelroren_control_details_descr
             lblOpis.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("opis"), "", 0)
             lblUzyt.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("uzyt"), "", 0)
 
-            lblDzial.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("dzial_nazwa"), "", 0)
-            lblDzial.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("dzial_nazwa"), "", 0)
             lblNumFakt.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("fakt_nr"), "", 0)
             lblDatFakt.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("fakt_dt"), "", 0)
             lblProducent.Text = TELRIVEL.FunkcjeWeb.WezStr(.SQLDReader("producent"), "", 0)

@@ -312,7 +312,7 @@ Public Class pelroren_control_details_modify_values
 
         Dim datFakt_cur_err, datFakt_err As Boolean
         Dim sb As New System.Text.StringBuilder
-        Dim datFakt As Date, datFakt_cur As Date
+        Dim datFakt_cur As Date
 
         Dim numFakt_cur As String = ViewState.Item("DNFAK")
         Dim Opis As String, numFakt As String, uzyt As String, datFakt_new As Date
@@ -329,8 +329,7 @@ Public Class pelroren_control_details_modify_values
         ' The length limits match the VarChar sizes of the matching procedure parameters.
         Opis = WezStr(tbOpis.Text, "", 2000)
         uzyt = WezStrCapitalized(tbUzyt.Text, "", 100)
-        datFakt = WezDate(tbDatFakt.Text, datFakt_err, "1900-01-01", "yyyy-MM-dd")
-        datFakt_new = datFakt
+        datFakt_new = WezDate(tbDatFakt.Text, datFakt_err, "1900-01-01", "yyyy-MM-dd")
         numFakt = WezStr(tbNumFakt.Text, "", 50)
         producent_new = WezStrCapitalized(tbProduc.Text, "", 100)
         serial_new = WezStr(tbSerialNo.Text, "", 100)

@@ -84,16 +84,16 @@ Public Class pelroren_form_details_prn
         Select Case sDo
             Case "prn_inwent"
                 Dim sTyp As String = TELRIVEL.FunkcjeWeb.WezStr(TELRIVEL.FunkcjeWeb.WezParam("TYP", False, 0), "", 0)
-                Dim sLok As String = CStr(TELRIVEL.FunkcjeWeb.WezInt(TELRIVEL.FunkcjeWeb.WezParam("LOK", False, 0), 0))
-                Dim sDzi As String = CStr(TELRIVEL.FunkcjeWeb.WezInt(TELRIVEL.FunkcjeWeb.WezParam("DZI", False, 0), 0))
+                Dim iLok As Integer = TELRIVEL.FunkcjeWeb.WezInt(TELRIVEL.FunkcjeWeb.WezParam("LOK", False, 0), 0)
+                Dim iDzi As Integer = TELRIVEL.FunkcjeWeb.WezInt(TELRIVEL.FunkcjeWeb.WezParam("DZI", False, 0), 0)
 
 
                 oData.CreateDataAdapter("ws_srtrw_search_inwent")
                 oData.AddParamToAdapter("@typ", sTyp, SqlDbType.Char, 1)
-                oData.AddParamToAdapter("@ID_lokalu", sLok, SqlDbType.Int)
+                oData.AddParamToAdapter("@ID_lokalu", iLok, SqlDbType.Int)
                 ' A negative DZI is passed as a database NULL. Zero or above is sent as the number
                 ' itself.
-                oData.AddParamToAdapter("@ID_dzialu", IIf(CDbl(sDzi) >= 0, sDzi, System.DBNull.Value), SqlDbType.Int)
+                oData.AddParamToAdapter("@ID_dzialu", IIf(iDzi >= 0, iDzi, System.DBNull.Value), SqlDbType.Int)
                 oData.FillDataSet(ds)
             ' These four documents describe a single asset operation, chosen by ID (asset) and OID
             ' (operation).
